@@ -1,6 +1,22 @@
 namespace C1.Util.Licensing
 {
 	/// <summary>
+	/// Names the version and the license context of a product.
+	/// </summary>
+	[System.AttributeUsage(System.AttributeTargets.Assembly | System.AttributeTargets.Class, Inherited = false, AllowMultiple = true)]
+	internal class C1ProductInfoAttribute : System.Attribute
+	{
+		internal readonly string Version;
+		internal readonly string LicenseContext;
+		public C1ProductInfoAttribute(string version, string licenseContext)
+		{
+			// Null and empty both become empty text, so the stored values are never null.
+			Version = (string.IsNullOrEmpty(version)) ? string.Empty : version;
+			LicenseContext = (string.IsNullOrEmpty(licenseContext)) ? string.Empty : licenseContext;
+		}
+	}
+
+	/// <summary>
 	/// No longer used.
 	/// </summary>
 	[System.Obsolete("This is no longer used, just remove it.", true)]
