@@ -130,7 +130,7 @@ Public Class NetChartCollection
         Me._ChartTypes = arg
     End Sub
 
-    Private _Window As Window1
+    Private _Window As MainWindow
     Private _SelectedChartType As ChartTypeEnum
     Public Sub Show() Implements INetChartCollection.Show
         ' Data is loaded only on the first Show. Later calls just make the existing window visible
@@ -142,11 +142,11 @@ Public Class NetChartCollection
             Next
 
 
-            Me._Window = New Window1(Me)
+            Me._Window = New MainWindow(Me)
             AddHandler Me._Window.cbChartType.SelectedIndexChanged, AddressOf Me.ChartTypeSelectionChanged
             Me._Window.Show()
         Else
-            Me._Window.Visibility = Windows.Visibility.Visible
+            Me._Window.Visibility = Visibility.Visible
         End If
 
 
