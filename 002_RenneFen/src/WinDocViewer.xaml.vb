@@ -46,7 +46,7 @@ Public Class MyDocViewer
         Catch ex As Exception
             MsgBox("Erro na impressão: " & ex.Message)
         Finally
-            m_Wait.Dispose()
+            If m_Wait IsNot Nothing Then m_Wait.Dispose()
         End Try
     End Sub
 End Class
