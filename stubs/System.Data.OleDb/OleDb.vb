@@ -30,7 +30,7 @@ Namespace System.Data.OleDb
         End Sub
 
         ''' <summary>
-        ''' Runs the query into a table named srcTable and returns its row count. A closed
+        ''' Runs the query into a new table named srcTable and returns its row count. A closed
         ''' connection is opened for the query and closed again after it.
         ''' </summary>
         Public Function Fill(ByVal dataSet As DataSet, ByVal srcTable As String) As Integer
@@ -41,10 +41,9 @@ Namespace System.Data.OleDb
                 Using cmd As SqliteCommand = conn.CreateCommand()
                     cmd.CommandText = _SelectCommandText
                     Using reader As SqliteDataReader = cmd.ExecuteReader()
-                        Dim table As DataTable = If(dataSet.Tables(srcTable), dataSet.Tables.Add(srcTable))
-                        Dim before As Integer = table.Rows.Count
+                        Dim table As DataTable = dataSet.Tables.Add(srcTable)
                         table.Load(reader)
-                        Return table.Rows.Count - before
+                        Return table.Rows.Count
                     End Using
                 End Using
             Finally
