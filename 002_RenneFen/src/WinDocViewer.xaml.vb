@@ -38,10 +38,10 @@ Public Class MyDocViewer
             ' the print job description.
             Dim dad As WinDocViewer = CType(Window.GetWindow(Me), WinDocViewer)
 
+            m_Wait = New WpfHourGlass()
             ' We want to PRINT WITHOUT SHOWING PAGE SETUP (obviously, we need to add our own page setup, in our DLL)
             Me._PrintDialogObject.PrintDocument(Me.Document.DocumentPaginator, dad.Title)
 
-            m_Wait = New WpfHourGlass()
             MsgBox("Gráficos impressos com sucesso!")
         Catch ex As Exception
             MsgBox("Erro na impressão: " & ex.Message)
