@@ -79,22 +79,23 @@ Public Class NETChart
     Friend Sub LoadData(ByVal ConnectionString As String)
         ' The connection is not opened here. Fill opens and closes it for each query when it is
         ' closed.
-        Dim conn As New OleDbConnection(ConnectionString)
+        Using conn As New OleDbConnection(ConnectionString)
 
-        For i As Integer = 0 To Me.SQLQueries.Length - 1
-            ' 0) Declare the variables that will read my data from SQL
-            Dim dta As New OleDbDataAdapter(Me.SQLQueries(i), conn)
-            ' A fresh DataSet per query guarantees that Tables(0) is the table of this query.
-            Me.ds = New DataSet()
+            For i As Integer = 0 To Me.SQLQueries.Length - 1
+                ' 0) Declare the variables that will read my data from SQL
+                Using dta As New OleDbDataAdapter(Me.SQLQueries(i), conn)
+                    ' A fresh DataSet per query guarantees that Tables(0) is the table of this query.
+                    Me.ds = New DataSet()
 
-            ' 1) Fill the DataSet with the table created by sqlQueries(i)
-            dta.Fill(ds, "DataSerie" + i.ToString())
-            dta.Dispose()
+                    ' 1) Fill the DataSet with the table created by sqlQueries(i)
+                    dta.Fill(ds, "DataSerie" + i.ToString())
+                End Using
 
-            ' 2) Add this Table to my Collection
-            Me._Data.Add(ds.Tables(0))
+                ' 2) Add this Table to my Collection
+                Me._Data.Add(ds.Tables(0))
 
-        Next
+            Next
+        End Using
 
         Dim dt As DataTable
         Dim dc As DataColumn

@@ -8,6 +8,7 @@ Imports Microsoft.Data.Sqlite
 Namespace System.Data.OleDb
 
     Public NotInheritable Class OleDbConnection
+        Implements IDisposable
 
         Friend ReadOnly Connection As SqliteConnection
 
@@ -15,6 +16,10 @@ Namespace System.Data.OleDb
             Dim builder As New DbConnectionStringBuilder() With {.ConnectionString = connectionString}
             builder.Remove("Provider")
             Connection = New SqliteConnection(builder.ConnectionString)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Connection.Dispose()
         End Sub
     End Class
 
