@@ -24,7 +24,6 @@ Public Class NetChartCollection
     Shared Sub New()
         ' Load the values for the ChartTypes
         Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim names() As String = asm.GetManifestResourceNames()
 
         ' The resource name must match exactly, including the namespace prefix.
         Dim stream As System.IO.Stream = asm.GetManifestResourceStream("RenneFen.ChartTypesPT.txt")
@@ -35,16 +34,16 @@ Public Class NetChartCollection
         End While
         ' This drops the trailing separator and any trailing blank lines. A blank line in the
         ' middle has no "=", and reading tmp(1) then fails.
-        content = content.TrimEnd(Char.Parse("|"))
+        content = content.TrimEnd("|"c)
         sr.Close()
         stream.Close()
         sr.Dispose()
         stream.Dispose()
 
-        Dim records() As String = content.Split(Char.Parse("|"))
+        Dim records() As String = content.Split("|"c)
         Dim tmp() As String
         For i As Integer = 0 To records.Length - 1
-            tmp = records(i).Split(Char.Parse("="))
+            tmp = records(i).Split("="c)
 
             _ChartTypeValues.Add(tmp(0), CInt(tmp(1)))
             ' The number text is converted implicitly to ChartType for the reverse lookup.
@@ -94,8 +93,7 @@ Public Class NetChartCollection
     Friend Function GetChartTypeNames() As String()
         ' ChartTypes must be set before this call. Every type in it needs an entry in the resource
         ' file, or Item throws KeyNotFoundException.
-        Dim types(-1) As String
-        ReDim types(Me._ChartTypes.Length - 1)
+        Dim types(Me._ChartTypes.Length - 1) As String
         For i As Integer = 0 To Me._ChartTypes.Length - 1
             types(i) = _ChartTypeNames.Item(Me._ChartTypes(i))
         Next
