@@ -53,7 +53,7 @@ Public Class NETChart
     End Property
 
     ''' <summary>
-    ''' Implementation of INetChart.SQLQuery
+    ''' Implementation of INetChart.SQLQueries
     ''' </summary>
     Public Property SQLQueries() As String() Implements INetChart.SQLQueries
         Get
@@ -115,9 +115,7 @@ Public Class NETChart
             Next
 
             ' An empty result gives a zero-length array, which is still added as a series.
-            ReDim values(-1)
-            ' For each one of the values re-dimension
-            ReDim Preserve values(dt.Rows.Count - 1)
+            ReDim values(dt.Rows.Count - 1)
             ' Item names come only from the first table. Later series are expected to have the
             ' same rows in the same order.
             If HasTitulos = False Then ReDim Preserve Me._ItemNames(dt.Rows.Count - 1)
@@ -128,7 +126,7 @@ Public Class NETChart
                 values(i) = CDbl(dt.Rows(i).Item(dataColumnName))
                 If HasTitulos = False Then Me._ItemNames(i) = CStr(dt.Rows(i).Item(Me._SQLNameField))
             Next
-            If HasTitulos = False Then HasTitulos = True
+            HasTitulos = True
 
             Me._DataSeriesValues.Add(values)
         Next
