@@ -30,8 +30,6 @@ Public NotInheritable Class PrintHelper
         ' Offsets can reach parts that lie beyond the visible window.
         toPrint.Measure(New System.Windows.Size(Double.PositiveInfinity, Double.PositiveInfinity))
         toPrint.Arrange(New Rect(New System.Windows.Point(0, 0), toPrint.DesiredSize))
-        Dim scaleChart As Size = toPrint.DesiredSize
-        Dim CaptionHeight As Double = 0
 
 
         ' We'll create as many pages as we have sections defined in the Offsets
