@@ -37,7 +37,6 @@ Partial Public Class MainWindow
 
         'Coloca SerieCharts no Primeiro Painel
         Dim nSerie As Long
-        Dim nIndiceAnt As Long = -1
         Dim ds As DataSeries
         c1Chart1.Data.ItemNames = colCharts(0).ItemNames
         For nSerie = 0 To colCharts(0).DataSeriesValues.Count - 1
@@ -84,8 +83,6 @@ Partial Public Class MainWindow
 
         'dá para exibir nos segundo gráfico apenas se tiver 2 gráficos no modelo
         If colCharts.Count > 1 AndAlso colCharts(1).ItemNames.Count > 0 Then
-            Dim lstNItem As New List(Of KeyValuePair(Of Object, Double))
-            nIndiceAnt = -1
             c1Chart2.Data.ItemNames = colCharts(1).ItemNames
 
             For nSerie = 0 To colCharts(1).DataSeriesValues.Count - 1
@@ -418,9 +415,7 @@ Partial Public Class MainWindow
             ' The last point triggers the band labels, since only then are all bar positions in
             ' the list.
             If p.DataPoint.PointIndex = ChartDefs(0).ItemNames.Length - 1 Then
-                If ChartDefs.DisplayABC Then
-                    UpdateABCLabels(1)
-                End If
+                UpdateABCLabels(1)
             End If
 
             If p.DataPoint.PointIndex <= ABCIntervals1(0).FinalIndex Then
@@ -668,7 +663,7 @@ Partial Public Class MainWindow
         Else
             ' Later pages start at the top of legend item z, the first item that did not fit on
             ' the previous page.
-            Dim ContainerItem As UIElement = CType(CType(legend.ItemContainerGenerator.ContainerFromIndex(z), UIElement), UIElement)
+            Dim ContainerItem As UIElement = CType(legend.ItemContainerGenerator.ContainerFromIndex(z), UIElement)
             Dim slot As Rect = LayoutInformation.GetLayoutSlot(ContainerItem)
             Dim Panel As System.Windows.Controls.WrapPanel = CType(VisualTreeHelper.GetParent(ContainerItem), System.Windows.Controls.WrapPanel)
             Dim result As GeneralTransform = Panel.TransformToAncestor(GridCharts)
@@ -678,7 +673,7 @@ Partial Public Class MainWindow
 
         Dim posza As Long
         For posza = z To legend.Items.Count - 1
-            Dim ContainerItem As UIElement = CType(CType(legend.ItemContainerGenerator.ContainerFromIndex(posza), UIElement), UIElement)
+            Dim ContainerItem As UIElement = CType(legend.ItemContainerGenerator.ContainerFromIndex(posza), UIElement)
             Dim slot As Rect = LayoutInformation.GetLayoutSlot(ContainerItem)
             Dim Panel As System.Windows.Controls.WrapPanel = CType(VisualTreeHelper.GetParent(ContainerItem), System.Windows.Controls.WrapPanel)
             Dim result As GeneralTransform = Panel.TransformToAncestor(GridCharts)
@@ -694,7 +689,7 @@ Partial Public Class MainWindow
             End If
 
         Next
-        Dim ContainerItemy As UIElement = CType(CType(legend.ItemContainerGenerator.ContainerFromIndex(posza - 1), UIElement), UIElement)
+        Dim ContainerItemy As UIElement = CType(legend.ItemContainerGenerator.ContainerFromIndex(posza - 1), UIElement)
         Dim slota As Rect = LayoutInformation.GetLayoutSlot(ContainerItemy)
         Dim Panela As System.Windows.Controls.WrapPanel = CType(VisualTreeHelper.GetParent(ContainerItemy), System.Windows.Controls.WrapPanel)
         Dim resulta As GeneralTransform = Panela.TransformToAncestor(GridCharts)
@@ -703,7 +698,6 @@ Partial Public Class MainWindow
         rt.Height = itemsptoa.Y + slota.Height - (rt.Y + rt.Height) + rt.Height
         offsets.Add(rt)
 
-        Dim pointRelLegend = legend.TranslatePoint(New Point(0, legend.ActualHeight), GridCharts)
         ' -1 once every legend item is on a page.
         If posza > legend.Items.Count - 1 Then
             z = -1
