@@ -562,7 +562,7 @@ Partial Public Class MainWindow
     Private Function MakeColumnChartRts(ByVal offsets As List(Of Rect),
                        ByVal VisibleSize As System.Windows.Size,
                        ByVal numpage As Long,
-                       ByVal z As Long, chart As C1Chart, legend As C1ChartLegend, PlotElements As List(Of PlotElement)) As Long
+                       ByVal firstIndex As Long, chart As C1Chart, legend As C1ChartLegend, PlotElements As List(Of PlotElement)) As Long
         Dim atPoint As New Point(0, 0)
         'cria o ret da pagina
         Dim pointRelOf1ST As Point = chart.TranslatePoint(atPoint, GridCharts) 'porque o offset é negativo pro coord do chart
@@ -570,11 +570,11 @@ Partial Public Class MainWindow
         ' margin, so each slice prints with the legend under it.
         Dim rt As New Rect(0, pointRelOf1ST.Y, 0, chart.ActualHeight + legend.ActualHeight)
         If legend.Margin <> New Thickness Then rt.Height += legend.Margin.Top
-        Dim PlotElement As PlotElement
+        Dim bar As PlotElement
 
-        PlotElement = PlotElements(z)
+        bar = PlotElements(firstIndex)
 
-        Dim daWidth = PlotElement.ActualWidth 'já que vai juntar com ele na continua
+        Dim barWidth = bar.ActualWidth 'já que vai juntar com ele na continua
         Dim pointRel As Point
 
         ' The first page starts at X 0 to keep the value-axis labels; later pages start at the
@@ -582,37 +582,37 @@ Partial Public Class MainWindow
         If numpage = 0 Then
             rt.Width = XVerticalAxe
         Else
-            pointRel = PlotElement.TranslatePoint(PlotElement.RenderedGeometry.Bounds.Location, GridCharts)
+            pointRel = bar.TranslatePoint(bar.RenderedGeometry.Bounds.Location, GridCharts)
             rt.X = pointRel.X
         End If
 
-        Dim posza As Long
-        For posza = z To PlotElements.Count - 1
-            pointRel = PlotElements(posza).TranslatePoint(PlotElements(posza).RenderedGeometry.Bounds.Location, GridCharts)
+        Dim index As Long
+        For index = firstIndex To PlotElements.Count - 1
+            pointRel = PlotElements(index).TranslatePoint(PlotElements(index).RenderedGeometry.Bounds.Location, GridCharts)
             ' This reduces to the bar's right edge minus the page's left edge, because rt.Width
             ' cancels out. That is the width the page needs to reach the end of this bar. With
-            ' rt.X = 0, a bar at X 700 and daWidth 14 it is 714, and the bar is kept only if the
+            ' rt.X = 0, a bar at X 700 and barWidth 14 it is 714, and the bar is kept only if the
             ' printable width is at least 714. Every bar is taken to be as wide as the page's
             ' first bar.
-            Dim dañada = pointRel.X + daWidth - (rt.X + rt.Width) + rt.Width
-            If dañada <= VisibleSize.Width Then
+            Dim neededWidth = pointRel.X + barWidth - (rt.X + rt.Width) + rt.Width
+            If neededWidth <= VisibleSize.Width Then
             Else
                 Exit For
             End If
         Next
-        ' The page ends at the last bar that fitted; the next page starts at posza.
-        PlotElement = PlotElements(posza - 1)
-        pointRel = PlotElement.TranslatePoint(PlotElement.RenderedGeometry.Bounds.Location, GridCharts)
-        rt.Width = pointRel.X + daWidth - (rt.X + rt.Width) + rt.Width
+        ' The page ends at the last bar that fitted; the next page starts at the bar after it.
+        bar = PlotElements(index - 1)
+        pointRel = bar.TranslatePoint(bar.RenderedGeometry.Bounds.Location, GridCharts)
+        rt.Width = pointRel.X + barWidth - (rt.X + rt.Width) + rt.Width
         offsets.Add(rt)
 
         ' -1 ends the caller's loop once every bar is on a page.
-        If posza > PlotElements.Count - 1 Then
-            z = -1
+        If index > PlotElements.Count - 1 Then
+            firstIndex = -1
         Else
-            z = posza
+            firstIndex = index
         End If
-        Return z
+        Return firstIndex
     End Function
 
 
@@ -647,7 +647,7 @@ Partial Public Class MainWindow
     Private Function MakePizzaChartRts(ByVal offsets As List(Of Rect),
                        ByVal VisibleSize As System.Windows.Size,
                        ByVal numpage As Long,
-                       ByVal z As Long, chart As C1Chart, legend As C1ChartLegend) As Long
+                       ByVal firstIndex As Long, chart As C1Chart, legend As C1ChartLegend) As Long
 
         Dim atPoint As New Point(0, 0)
         'cria o ret da pagina
@@ -661,50 +661,50 @@ Partial Public Class MainWindow
             rt = New Rect(0, pointRelOf1ST.Y, GridCharts.ActualWidth, chart.ActualHeight)
             If legend.Margin <> New Thickness Then rt.Height += legend.Margin.Top
         Else
-            ' Later pages start at the top of legend item z, the first item that did not fit on
-            ' the previous page.
-            Dim ContainerItem As UIElement = CType(legend.ItemContainerGenerator.ContainerFromIndex(z), UIElement)
+            ' Later pages start at the top of legend item firstIndex, the first item that did not
+            ' fit on the previous page.
+            Dim ContainerItem As UIElement = CType(legend.ItemContainerGenerator.ContainerFromIndex(firstIndex), UIElement)
             Dim slot As Rect = LayoutInformation.GetLayoutSlot(ContainerItem)
             Dim Panel As System.Windows.Controls.WrapPanel = CType(VisualTreeHelper.GetParent(ContainerItem), System.Windows.Controls.WrapPanel)
             Dim result As GeneralTransform = Panel.TransformToAncestor(GridCharts)
-            Dim itemspto As Point = result.Transform(New Point(slot.X, slot.Y))
-            rt = New Rect(0, itemspto.Y, GridCharts.ActualWidth, 0)
+            Dim itemPoint As Point = result.Transform(New Point(slot.X, slot.Y))
+            rt = New Rect(0, itemPoint.Y, GridCharts.ActualWidth, 0)
         End If
 
-        Dim posza As Long
-        For posza = z To legend.Items.Count - 1
-            Dim ContainerItem As UIElement = CType(legend.ItemContainerGenerator.ContainerFromIndex(posza), UIElement)
+        Dim index As Long
+        For index = firstIndex To legend.Items.Count - 1
+            Dim ContainerItem As UIElement = CType(legend.ItemContainerGenerator.ContainerFromIndex(index), UIElement)
             Dim slot As Rect = LayoutInformation.GetLayoutSlot(ContainerItem)
             Dim Panel As System.Windows.Controls.WrapPanel = CType(VisualTreeHelper.GetParent(ContainerItem), System.Windows.Controls.WrapPanel)
             Dim result As GeneralTransform = Panel.TransformToAncestor(GridCharts)
-            Dim itemspto As Point = result.Transform(New Point(slot.X, slot.Y))
+            Dim itemPoint As Point = result.Transform(New Point(slot.X, slot.Y))
             ' This reduces to the legend item's bottom minus the page top, checked against the
             ' printable height less the caption label. Items are walked in order, so the page ends
             ' before the first item whose bottom would overflow.
-            Dim dañada = itemspto.Y + slot.Height - (rt.Y + rt.Height) + rt.Height
-            If dañada <= VisibleSizeMinus.Height Then
+            Dim neededHeight = itemPoint.Y + slot.Height - (rt.Y + rt.Height) + rt.Height
+            If neededHeight <= VisibleSizeMinus.Height Then
 
             Else
                 Exit For
             End If
 
         Next
-        Dim ContainerItemy As UIElement = CType(legend.ItemContainerGenerator.ContainerFromIndex(posza - 1), UIElement)
-        Dim slota As Rect = LayoutInformation.GetLayoutSlot(ContainerItemy)
-        Dim Panela As System.Windows.Controls.WrapPanel = CType(VisualTreeHelper.GetParent(ContainerItemy), System.Windows.Controls.WrapPanel)
-        Dim resulta As GeneralTransform = Panela.TransformToAncestor(GridCharts)
-        Dim itemsptoa As Point = resulta.Transform(New Point(slota.X, slota.Y))
+        Dim lastItem As UIElement = CType(legend.ItemContainerGenerator.ContainerFromIndex(index - 1), UIElement)
+        Dim lastSlot As Rect = LayoutInformation.GetLayoutSlot(lastItem)
+        Dim lastPanel As System.Windows.Controls.WrapPanel = CType(VisualTreeHelper.GetParent(lastItem), System.Windows.Controls.WrapPanel)
+        Dim lastTransform As GeneralTransform = lastPanel.TransformToAncestor(GridCharts)
+        Dim lastItemPoint As Point = lastTransform.Transform(New Point(lastSlot.X, lastSlot.Y))
         ' The height runs to the bottom of the last item that fitted.
-        rt.Height = itemsptoa.Y + slota.Height - (rt.Y + rt.Height) + rt.Height
+        rt.Height = lastItemPoint.Y + lastSlot.Height - (rt.Y + rt.Height) + rt.Height
         offsets.Add(rt)
 
         ' -1 once every legend item is on a page.
-        If posza > legend.Items.Count - 1 Then
-            z = -1
+        If index > legend.Items.Count - 1 Then
+            firstIndex = -1
         Else
-            z = posza
+            firstIndex = index
         End If
-        Return z
+        Return firstIndex
 
     End Function
 #End Region
